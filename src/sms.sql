@@ -1,0 +1,5 @@
+CREATE DATABASE IF NOT EXISTS tpsms;
+CREATE DATABASE IF NOT EXISTS tphr;
+CREATE TABLE IF NOT EXISTS tpsms.sms (Scheduleid INT, recipientid VARCHAR(20), recipient VARCHAR(20), msg TEXT,
+  IsSend INT, PlanSendDate DATETIME, Pdate DATETIME);
+CREATE TABLE IF NOT EXISTS tphr.employee (empcode VARCHAR(20), EmpName VARCHAR(99));
