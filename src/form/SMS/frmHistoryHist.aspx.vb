@@ -18,7 +18,7 @@ Partial Class form_SMS_frmHistoryHist
         Dim strs As String()
         Dim Schedule, RecipientName As String
         RecipientName = ""
-        Schedule = Request.QueryString("strScheduleId").ToString
+        Schedule = Request.QueryString("strScheduleId")
         strSQL = "SELECT recipientid, '' as RecipientName,if(IsSend=0,'Not Send', if (IsSend=1,'Send','Fail') )as Flag, recipient,msg,PlanSendDate,Pdate" & _
                 " FROM tpsms.sms where Scheduleid=?Scheduleid order by PlanSendDate asc "
 
