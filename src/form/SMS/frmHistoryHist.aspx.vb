@@ -13,7 +13,7 @@ Partial Class form_SMS_frmHistoryHist
         Dim bytes() As Byte
         Dim rptTmp As Microsoft.Reporting.WebForms.ReportDataSource
 
-        Dim RptDts As Microsoft.Reporting.WebForms.Warning()
+        Dim Warnings As Microsoft.Reporting.WebForms.Warning()
         Dim MimeType, Encoding, FileNameExtension As String
         Dim strs As String()
         Dim Schedule, RecipientName As String
@@ -43,9 +43,9 @@ Partial Class form_SMS_frmHistoryHist
         Encoding = Nothing
         FileNameExtension = Nothing
         strs = Nothing
-        RptDts = Nothing
+        Warnings = Nothing
         bytes = ReportViewer1.LocalReport.Render("PDF", Nothing, MimeType, _
-                Encoding, FileNameExtension, strs, RptDts)
+                Encoding, FileNameExtension, strs, Warnings)
 
         Response.Buffer = True
 
