@@ -9,7 +9,6 @@ Partial Class form_SMS_frmHistoryHist
         Dim dt As New DataTable
         Dim i As Integer = 0
         Dim strSQL As String
-        Dim strStartDate, strEndDate As String
         Dim bytes() As Byte
         Dim rptTmp As Microsoft.Reporting.WebForms.ReportDataSource
 
@@ -63,12 +62,8 @@ Partial Class form_SMS_frmHistoryHist
     Private Function GetRecipientName(ByVal vstrRecipientID As String) As String
         Dim strsql As String = ""
         Dim dt, dtE As New DataTable
-        Dim i, iEmp As Integer
         Dim _htin As New Hashtable
         Dim strRecipientName As String = ""
-
-        iEmp = 0
-        i = 0
 
         _htin = New Hashtable
         dt = New DataTable
