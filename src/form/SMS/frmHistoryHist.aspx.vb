@@ -65,10 +65,6 @@ Partial Class form_SMS_frmHistoryHist
         Dim _htin As New Hashtable
         Dim strRecipientName As String = ""
 
-        _htin = New Hashtable
-        dt = New DataTable
-        dtE = New DataTable
-
         _htin.Clear()
         dt.Clear()
 
